@@ -822,4 +822,10 @@ Partial Public Class setup_systemsettings
         End If
     End Sub
 
+    ''' <summary>
+    ''' Mono's System.Web has no Control.ValidateRequestMode, which the generated class sets to
+    ''' Disabled; web.config turns request validation off for the page instead.
+    ''' </summary>
+    Public Shadows Property ValidateRequestMode As ValidateRequestMode
+
 End Class

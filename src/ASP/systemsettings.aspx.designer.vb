@@ -8,6 +8,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
 Public Class setup_systemsettings_aspx
     Inherits Global.setup_systemsettings
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object
