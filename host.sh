@@ -14,7 +14,7 @@ export MONO_MANAGED_WATCHER=disabled
 install() {
     apt-get update -qq
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete mono-fastcgi-server4 nginx-light \
-        mariadb-server binutils-mingw-w64-x86-64 nodejs npm >/dev/null
+        mariadb-server binutils-mingw-w64-x86-64 >/dev/null
 }
 
 build() {
