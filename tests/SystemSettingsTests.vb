@@ -63,28 +63,21 @@ Public Class SystemSettingsTests
         Assert.Contains("alert('\u0027UserName\u0027 field is blank, so account validation cannot occur.')", page.Html)
     End Sub
 
-    ' A name with filter characters is found through the escaping of EscapeLdapFilterValue.
+    Private Const NotFound As String = "Domain or Account not found, or UserName/Password do not match."
+
+    ' CORP\svc(sync) is found only through the escaping of EscapeLdapFilterValue.
     <Theory>
-    <InlineData("corp\alice", "Secret-Alice1")>
-    <InlineData("CORP\svc(sync)", "Sync-Passw0rd")>
-    Public Sub CheckAccount_RightPassword_Matches(ByVal userName As String, ByVal password As String)
+    <InlineData("corp\alice", "Secret-Alice1", "checkpassword_ok.png", "UserName and Password matches")>
+    <InlineData("CORP\svc(sync)", "Sync-Passw0rd", "checkpassword_ok.png", "UserName and Password matches")>
+    <InlineData("corp\alice", "wrong", "checkpassword_error.png", NotFound)>
+    <InlineData("corp\nobody", "Secret-Alice1", "checkpassword_error.png", NotFound)>
+    <InlineData("alice", "Secret-Alice1", "checkpassword_error.png", NotFound)>
+    Public Sub CheckAccount_ShowsWhetherTheAccountMatches(ByVal userName As String, ByVal password As String, ByVal image As String, ByVal status As String)
         Dim page As New Browser()
         page.Post("CheckPasswordButton1.x", "5", "CheckPasswordButton1.y", "5", "ADDomainLDAP", "DC=localhost", "WindowsSyncUserID", userName, "WindowsSyncPassword", password)
 
-        Assert.Contains("checkpassword_ok.png", page.Input("CheckPasswordButton1"))
-        Assert.Contains("ShowVerifyStatus1('UserName and Password matches');", page.Html)
-    End Sub
-
-    <Theory>
-    <InlineData("corp\alice", "wrong")>
-    <InlineData("corp\nobody", "Secret-Alice1")>
-    <InlineData("alice", "Secret-Alice1")>
-    Public Sub CheckAccount_WrongPasswordOrAccount_ShowsTheError(ByVal userName As String, ByVal password As String)
-        Dim page As New Browser()
-        page.Post("CheckPasswordButton1.x", "5", "CheckPasswordButton1.y", "5", "ADDomainLDAP", "DC=localhost", "WindowsSyncUserID", userName, "WindowsSyncPassword", password)
-
-        Assert.Contains("checkpassword_error.png", page.Input("CheckPasswordButton1"))
-        Assert.Contains("ShowVerifyStatus1('Domain or Account not found, or UserName/Password do not match.');", page.Html)
+        Assert.Contains(image, page.Input("CheckPasswordButton1"))
+        Assert.Contains("ShowVerifyStatus1('" & status & "');", page.Html)
     End Sub
 
     ' Job 4
