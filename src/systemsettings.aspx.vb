@@ -132,7 +132,7 @@ Partial Public Class setup_systemsettings
         HttpContext.Current.Session("FIPSMode") = FIPSMode.SelectedValue
 
         FIPSCompliant = ""
-        If AuthenticationMedthod.SelectedValue = "AD" Then
+        If FIPSMode.SelectedValue = "True" Then
             FIPSCompliant = "True"
         Else
             FIPSCompliant = "False"

@@ -101,17 +101,17 @@ Public Class SystemSettingsTests
                                                 "EmailServer", "mail.example.com", "PortNumber", "", "MB_SMTPAddress", "setup@example.com", "ProxyServer", "proxy:3128")
 
         Assert.Equal("/setup/createadminaccount.aspx", page.Location)
-        Dim settings As String() = Host.Row("SELECT SetupStage, EmailServer, PortNumber, SMTPAddress, ProxyServer, PasswordstateURL, FIPSMode, Secret3, Secret4, EmergencyAccessPassword FROM SystemSettings")
-        Assert.Equal({"Create Admin Account", "mail.example.com", "25", "setup@example.com", "proxy:3128", "http://localhost:8080", "False"}, settings.Take(7))
+        Dim settings As String() = Host.Row("SELECT SetupStage, EmailServer, PortNumber, SMTPAddress, ProxyServer, PasswordstateURL, FIPSMode, FIPSCompliant, Secret3, Secret4, EmergencyAccessPassword FROM SystemSettings")
+        Assert.Equal({"Create Admin Account", "mail.example.com", "25", "setup@example.com", "proxy:3128", "http://localhost:8080", "False", "False"}, settings.Take(8))
         Assert.Matches("^1-[0-9a-f]+$", AppSetting("Secret1"))
         Assert.Matches("^1-[0-9a-f]+$", AppSetting("Secret2"))
-        Assert.Matches("^2-[0-9a-f]+$", settings(7))
         Assert.Matches("^2-[0-9a-f]+$", settings(8))
+        Assert.Matches("^2-[0-9a-f]+$", settings(9))
 
         ' two of the three shares give back the key that encrypted the stored passwords
-        Dim key As Byte() = HexBytes(SecretCombiner.Combine(AppSetting("Secret1") & vbLf & settings(7)).RecoveredTextString)
+        Dim key As Byte() = HexBytes(SecretCombiner.Combine(AppSetting("Secret1") & vbLf & settings(8)).RecoveredTextString)
         Assert.Equal(32, key.Length)
-        Assert.Equal("Emergency-1", Host.Decrypt(settings(9), key))
+        Assert.Equal("Emergency-1", Host.Decrypt(settings(10), key))
         Dim account As String() = Host.Row("SELECT UserName, Password FROM PrivilegedAccounts WHERE PrivilegedAccountID = 1")
         Assert.Equal("corp\alice", account(0))
         Assert.Equal("Secret-Alice1", Host.Decrypt(account(1), key))
