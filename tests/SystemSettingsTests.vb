@@ -12,7 +12,6 @@ Public Class SystemSettingsTests
         Return browser
     End Function
 
-    ' Job 1
     <Fact>
     Public Sub Open_RendersTheFormAndLogsTheLoad()
         Dim page As New Browser()
@@ -36,7 +35,6 @@ Public Class SystemSettingsTests
         Assert.Equal("/setup/setupstage.aspx", New Browser().Location)
     End Sub
 
-    ' Job 2
     <Fact>
     Public Sub SwitchingAuthentication_TogglesTheADFields_AndKeepsTypedPasswords()
         Dim page As New Browser()
@@ -54,7 +52,6 @@ Public Class SystemSettingsTests
         Assert.NotEqual("", page.Input("CheckPasswordButton1"))
     End Sub
 
-    ' Job 3
     <Fact>
     Public Sub CheckAccount_BlankUserName_Alerts()
         Dim page As New Browser()
@@ -80,7 +77,6 @@ Public Class SystemSettingsTests
         Assert.Contains("ShowVerifyStatus1('" & status & "');", page.Html)
     End Sub
 
-    ' Job 4
     <Fact>
     Public Sub Next_BlankOrUnmatchedPasswords_AlertAndWriteNothing()
         Dim page As New Browser()
@@ -145,7 +141,6 @@ Public Class SystemSettingsTests
         Assert.Equal({""}, Host.Row("SELECT COALESCE(Password, '') FROM PrivilegedAccounts"))
     End Sub
 
-    ' Job 5
     <Theory>
     <InlineData("False")>
     <InlineData("True")>
