@@ -185,7 +185,7 @@ Partial Public Class setup_systemsettings
         ' The database shares are written before the web.config shares.
         UpdateKeysInSystemSettings()
 
-        UpdateSecertsWebConfigFile()
+        UpdateSecretsWebConfigFile()
 
         Dim InstallationName, LicenseCount, LicenseKey As String
         InstallationName = "Passwordstate Trial"
@@ -267,17 +267,17 @@ Partial Public Class setup_systemsettings
         End If
     End Sub
 
-    Public Shared Sub UpdateSecertsWebConfigFile()
-        Dim WebConfigContents, PathToWebConfig, ReadConfigFile, MakeConnectionString, ConfigConnectionString, ConnectionString, Secret1, Secret2, ConnectionStringToReplace As String
+    Public Shared Sub UpdateSecretsWebConfigFile()
+        Dim WebConfigContents, PathToWebConfig, ReadConfigFile, SecretEntry, ConfigConnectionString, NewWebConfigContents, Secret1, Secret2, EmptySecretEntry As String
         ReadConfigFile = ""
-        ConnectionString = ""
+        NewWebConfigContents = ""
         ConfigConnectionString = ""
         Secret1 = ""
         Secret2 = ""
         PathToWebConfig = ""
         WebConfigContents = ""
-        MakeConnectionString = ""
-        ConnectionStringToReplace = ""
+        SecretEntry = ""
+        EmptySecretEntry = ""
 
         Dim oConfig As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration("~")
         Dim oSection As AppSettingsSection = TryCast(oConfig.GetSection("appSettings"), System.Configuration.AppSettingsSection)
@@ -288,14 +288,14 @@ Partial Public Class setup_systemsettings
         ' Only the exact empty placeholder text is replaced. If the entry already has a value or
         ' is formatted differently, the file is left untouched.
         If WebConfigContents.IndexOf("<add key=""Secret1"" value="""" />") <> -1 Then
-            ConnectionStringToReplace = "<add key=""Secret1"" value="""" />"
-            MakeConnectionString = "<add key=""Secret1"" value=""" & HttpContext.Current.Session("Secret1") & """ />"
-            ConnectionString = WebConfigContents.Replace(ConnectionStringToReplace, MakeConnectionString)
+            EmptySecretEntry = "<add key=""Secret1"" value="""" />"
+            SecretEntry = "<add key=""Secret1"" value=""" & HttpContext.Current.Session("Secret1") & """ />"
+            NewWebConfigContents = WebConfigContents.Replace(EmptySecretEntry, SecretEntry)
             ' The reader must be closed before WriteTextFile recreates the same file, so it is
             ' closed in both branches.
             sr.Close()
 
-            WriteTextFile("/web.config", ConnectionString)
+            WriteTextFile("/web.config", NewWebConfigContents)
         Else
             sr.Close()
         End If
@@ -307,12 +307,12 @@ Partial Public Class setup_systemsettings
         WebConfigContents = sr.ReadToEnd
 
         If WebConfigContents.IndexOf("<add key=""Secret2"" value="""" />") <> -1 Then
-            ConnectionStringToReplace = "<add key=""Secret2"" value="""" />"
-            MakeConnectionString = "<add key=""Secret2"" value=""" & HttpContext.Current.Session("Secret2") & """ />"
-            ConnectionString = WebConfigContents.Replace(ConnectionStringToReplace, MakeConnectionString)
+            EmptySecretEntry = "<add key=""Secret2"" value="""" />"
+            SecretEntry = "<add key=""Secret2"" value=""" & HttpContext.Current.Session("Secret2") & """ />"
+            NewWebConfigContents = WebConfigContents.Replace(EmptySecretEntry, SecretEntry)
             sr.Close()
 
-            WriteTextFile("/web.config", ConnectionString)
+            WriteTextFile("/web.config", NewWebConfigContents)
         Else
             sr.Close()
         End If
@@ -338,16 +338,16 @@ Partial Public Class setup_systemsettings
 
         Dim connection As OleDbConnection
         Dim cmd As OleDbCommand
-        Dim InsertSQL As String = ""
+        Dim UpdateSQL As String = ""
         Dim intNumRowsInserted As Integer = 0
 
         ' The provider is prepended, so the configured connection string must not name one.
         connection = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
 
         ' There is no WHERE clause, so every SystemSettings row gets the same shares.
-        InsertSQL = "UPDATE [SystemSettings] SET Secret3 = ?, Secret4 = ?"
+        UpdateSQL = "UPDATE [SystemSettings] SET Secret3 = ?, Secret4 = ?"
 
-        cmd = New OleDbCommand(InsertSQL, connection)
+        cmd = New OleDbCommand(UpdateSQL, connection)
         cmd.Parameters.AddWithValue("Secret3", HttpContext.Current.Session("Secret3"))
         cmd.Parameters.AddWithValue("Secret4", HttpContext.Current.Session("Secret4"))
 
@@ -541,7 +541,7 @@ Partial Public Class setup_systemsettings
     ''' </summary>
     Public Shared Function Test_New_EncryptionKey(ByVal EncryptionKey As Object) As Boolean
         Dim intCount As Integer = 0
-        Dim y As Boolean = True
+        Dim KeyIsUsable As Boolean = True
         Dim Encryption1, Encryption2 As String
         Encryption1 = ""
         Encryption2 = ""
@@ -569,10 +569,10 @@ Partial Public Class setup_systemsettings
             HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(recoveredEK)
             HttpContext.Current.Session.Remove("Test_EncryptionKey")
         Catch ex As Exception
-            y = False ' Must regenerate the encryption key
+            KeyIsUsable = False ' Must regenerate the encryption key
         End Try
 
-        Return y
+        Return KeyIsUsable
     End Function
 
     ''' <summary>
@@ -581,7 +581,7 @@ Partial Public Class setup_systemsettings
     ''' </summary>
     Public Shared Function Test_New_EncryptionKey_FIPS(ByVal EncryptionKey As Object) As Boolean
         Dim intCount As Integer = 0
-        Dim y As Boolean = True
+        Dim KeyIsUsable As Boolean = True
         Dim Encryption1, Encryption2 As String
         Encryption1 = ""
         Encryption2 = ""
@@ -599,10 +599,10 @@ Partial Public Class setup_systemsettings
             HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(recoveredEK)
             HttpContext.Current.Session.Remove("Test_EncryptionKey")
         Catch ex As Exception
-            y = False ' Must regenerate the encryption key
+            KeyIsUsable = False ' Must regenerate the encryption key
         End Try
 
-        Return y
+        Return KeyIsUsable
     End Function
 
     ''' <summary>
@@ -611,7 +611,7 @@ Partial Public Class setup_systemsettings
     ''' </summary>
     Public Shared Function Test_New_HashKey(ByVal HashKey As Object) As Boolean
         Dim intCount As Integer = 0
-        Dim y As Boolean = True
+        Dim KeyIsUsable As Boolean = True
         Dim HashKey1, HashKey2 As String
         HashKey1 = ""
         HashKey2 = ""
@@ -634,20 +634,20 @@ Partial Public Class setup_systemsettings
             sb.AppendLine(HashKey1)
             sb.AppendLine(HashKey2)
             Dim combined1 As CombinedSecret = SecretCombiner.Combine(sb.ToString())
-            Dim recoveredEK As String = combined1.RecoveredTextString
+            Dim recoveredHK As String = combined1.RecoveredTextString
 
-            HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(recoveredEK)
+            HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(recoveredHK)
             HttpContext.Current.Session.Remove("Test_EncryptionKey")
         Catch ex As Exception
-            y = False ' Must regenerate the key
+            KeyIsUsable = False ' Must regenerate the key
         End Try
 
-        Return y
+        Return KeyIsUsable
     End Function
 
     Public Shared Function Test_New_HashKey_FIPS(ByVal HashKey As Object) As Boolean
         Dim intCount As Integer = 0
-        Dim y As Boolean = True
+        Dim KeyIsUsable As Boolean = True
         Dim HashKey1, HashKey2 As String
         HashKey1 = ""
         HashKey2 = ""
@@ -661,14 +661,14 @@ Partial Public Class setup_systemsettings
             HashKey2 = HMacKeyHex.Substring(HMacLength)
 
             ' Now try to join the HMacKey again to ensure we get the original key
-            Dim recoveredEK As String = HashKey1 & HashKey2
-            HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(recoveredEK)
+            Dim recoveredHK As String = HashKey1 & HashKey2
+            HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(recoveredHK)
             HttpContext.Current.Session.Remove("Test_EncryptionKey")
         Catch ex As Exception
-            y = False ' Must regenerate the key
+            KeyIsUsable = False ' Must regenerate the key
         End Try
 
-        Return y
+        Return KeyIsUsable
     End Function
 
     ''' <summary>
@@ -745,10 +745,10 @@ Partial Public Class setup_systemsettings
             SamAccountName = strLoginInfo(1)
             ADDomainFQDN = Passwordstate.ActiveDirectory.GetDomainFQDN(LCase(ADDomainLDAP.Text))
 
-            Dim LDAPPath As String = LCase(WindowsSyncUserID.Text)
+            Dim LDAPUserName As String = LCase(WindowsSyncUserID.Text)
 
             ' LDAP:// authentication
-            Dim objDomain As New DirectoryEntry("LDAP://" & ADDomainFQDN, LDAPPath, WindowsSyncPassword.Text, _
+            Dim objDomain As New DirectoryEntry("LDAP://" & ADDomainFQDN, LDAPUserName, WindowsSyncPassword.Text, _
                                            AuthenticationTypes.Secure)
 
             Using objDomain
