@@ -69,10 +69,10 @@ Partial Public Class setup_systemsettings
         Try
             Using entry As DirectoryEntry = New DirectoryEntry("LDAP://RootDSE")
                 ADDomainLDAP.Text = entry.Properties("defaultNamingContext").Value.ToString().ToLower()
-                ADDomainNetBIOS.Text = Environment.UserDomainName.ToString().ToLower()
+                ADDomainNetBIOS.Text = Environment.UserDomainName.ToLower()
                 ' The "domain\" prefix is pre-filled because the account check splits this field
                 ' on the backslash.
-                WindowsSyncUserID.Text = Environment.UserDomainName.ToString().ToLower() & "\"
+                WindowsSyncUserID.Text = Environment.UserDomainName.ToLower() & "\"
             End Using
         Catch ex As Exception
             'swallow error
@@ -268,19 +268,13 @@ Partial Public Class setup_systemsettings
     End Sub
 
     Public Shared Sub UpdateSecretsWebConfigFile()
-        Dim WebConfigContents, PathToWebConfig, ReadConfigFile, SecretEntry, ConfigConnectionString, NewWebConfigContents, Secret1, Secret2, EmptySecretEntry As String
-        ReadConfigFile = ""
+        Dim WebConfigContents, PathToWebConfig, SecretEntry, NewWebConfigContents, EmptySecretEntry As String
         NewWebConfigContents = ""
-        ConfigConnectionString = ""
-        Secret1 = ""
-        Secret2 = ""
         PathToWebConfig = ""
         WebConfigContents = ""
         SecretEntry = ""
         EmptySecretEntry = ""
 
-        Dim oConfig As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration("~")
-        Dim oSection As AppSettingsSection = TryCast(oConfig.GetSection("appSettings"), System.Configuration.AppSettingsSection)
         PathToWebConfig = HttpContext.Current.Server.MapPath("/web.config")
         Dim sr As System.IO.StreamReader = System.IO.File.OpenText(PathToWebConfig)
         WebConfigContents = sr.ReadToEnd
@@ -339,7 +333,6 @@ Partial Public Class setup_systemsettings
         Dim connection As OleDbConnection
         Dim cmd As OleDbCommand
         Dim UpdateSQL As String = ""
-        Dim intNumRowsInserted As Integer = 0
 
         ' The provider is prepended, so the configured connection string must not name one.
         connection = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
@@ -352,7 +345,7 @@ Partial Public Class setup_systemsettings
         cmd.Parameters.AddWithValue("Secret4", HttpContext.Current.Session("Secret4"))
 
         connection.Open()
-        intNumRowsInserted = cmd.ExecuteNonQuery()
+        cmd.ExecuteNonQuery()
         connection.Close()
 
         cmd.Dispose()
@@ -368,7 +361,7 @@ Partial Public Class setup_systemsettings
         Dim intCount As Integer = 0
 
         '; Split the encryption key into 3 parts.. 2 of which are required to reconstruct the key.
-        Dim SplitHexSecret As String = Crypto.ToHexString((CType(HttpContext.Current.Session("EncryptionKey"), Byte())))
+        Dim SplitHexSecret As String = Crypto.ToHexString(CType(HttpContext.Current.Session("EncryptionKey"), Byte()))
         For Each combinedShare As Object In SecretSplitter.SplitMessage(SplitHexSecret, 2, 3)
             If intCount = 0 Then
                 HttpContext.Current.Session("Secret1") = combinedShare ' Store in Session to write-out to web.config
@@ -380,7 +373,7 @@ Partial Public Class setup_systemsettings
         Next
 
         ' Split the HMAC Key into 3 parts.. 2 of which are required to reconstruct the key.
-        SplitHexSecret = Crypto.ToHexString((CType(HttpContext.Current.Session("HMACKey"), Byte())))
+        SplitHexSecret = Crypto.ToHexString(CType(HttpContext.Current.Session("HMACKey"), Byte()))
         intCount = 0
         For Each combinedShare As Object In SecretSplitter.SplitMessage(SplitHexSecret, 2, 3)
             If intCount = 0 Then
@@ -399,17 +392,15 @@ Partial Public Class setup_systemsettings
     ''' 4. Both halves are required.
     ''' </summary>
     Public Shared Sub SplitKeysIntoSecrets_FIPS()
-        Dim intCount As Integer = 0
-
         ' Split the encryption key into 2 parts.. both of which are required to reconstruct the key.
-        Dim EncKeyHex As String = Crypto.ToHexString((CType(HttpContext.Current.Session("EncryptionKey"), Byte())))
+        Dim EncKeyHex As String = Crypto.ToHexString(CType(HttpContext.Current.Session("EncryptionKey"), Byte()))
         Dim EncLength As Integer = EncKeyHex.Length \ 2
 
         HttpContext.Current.Session("Secret1") = EncKeyHex.Substring(0, EncLength)
         HttpContext.Current.Session("Secret3") = EncKeyHex.Substring(EncLength)
 
         ' Split the HMAC Key into 2 parts.. both of which are required to reconstruct the key.
-        Dim HMacKeyHex As String = Crypto.ToHexString((CType(HttpContext.Current.Session("HMACKey"), Byte())))
+        Dim HMacKeyHex As String = Crypto.ToHexString(CType(HttpContext.Current.Session("HMACKey"), Byte()))
         Dim HMacLength As Integer = HMacKeyHex.Length \ 2
 
         HttpContext.Current.Session("Secret2") = HMacKeyHex.Substring(0, HMacLength)
@@ -548,7 +539,7 @@ Partial Public Class setup_systemsettings
 
         Try
             '; Split the encryption key into 3 parts.. 2 of which are required to reconstruct the key.
-            Dim SplitHexSecret As String = Crypto.ToHexString((CType(EncryptionKey, Byte())))
+            Dim SplitHexSecret As String = Crypto.ToHexString(CType(EncryptionKey, Byte()))
             For Each combinedShare As Object In SecretSplitter.SplitMessage(SplitHexSecret, 2, 3)
                 If intCount = 0 Then
                     Encryption1 = combinedShare
@@ -580,7 +571,6 @@ Partial Public Class setup_systemsettings
     ''' secret sharing.
     ''' </summary>
     Public Shared Function Test_New_EncryptionKey_FIPS(ByVal EncryptionKey As Object) As Boolean
-        Dim intCount As Integer = 0
         Dim KeyIsUsable As Boolean = True
         Dim Encryption1, Encryption2 As String
         Encryption1 = ""
@@ -588,7 +578,7 @@ Partial Public Class setup_systemsettings
 
         Try
             '; Split the encryption key into 2 parts.. both of which are required to reconstruct the key.
-            Dim EncKeyHex As String = Crypto.ToHexString((CType(EncryptionKey, Byte())))
+            Dim EncKeyHex As String = Crypto.ToHexString(CType(EncryptionKey, Byte()))
             Dim EncLength As Integer = EncKeyHex.Length \ 2
 
             Encryption1 = EncKeyHex.Substring(0, EncLength)
@@ -618,7 +608,7 @@ Partial Public Class setup_systemsettings
 
         Try
             '; Split the HMACKey into 3 parts.. 2 of which are required to reconstruct the key.
-            Dim SplitHexSecret As String = Crypto.ToHexString((CType(HashKey, Byte())))
+            Dim SplitHexSecret As String = Crypto.ToHexString(CType(HashKey, Byte()))
             For Each combinedShare As Object In SecretSplitter.SplitMessage(SplitHexSecret, 2, 3)
                 If intCount = 0 Then
                     HashKey1 = combinedShare
@@ -646,7 +636,6 @@ Partial Public Class setup_systemsettings
     End Function
 
     Public Shared Function Test_New_HashKey_FIPS(ByVal HashKey As Object) As Boolean
-        Dim intCount As Integer = 0
         Dim KeyIsUsable As Boolean = True
         Dim HashKey1, HashKey2 As String
         HashKey1 = ""
@@ -654,7 +643,7 @@ Partial Public Class setup_systemsettings
 
         Try
             '; Split the HMAC Key into 2 parts.. both of which are required to reconstruct the key.
-            Dim HMacKeyHex As String = Crypto.ToHexString((CType(HashKey, Byte())))
+            Dim HMacKeyHex As String = Crypto.ToHexString(CType(HashKey, Byte()))
             Dim HMacLength As Integer = HMacKeyHex.Length \ 2
 
             HashKey1 = HMacKeyHex.Substring(0, HMacLength)
@@ -678,9 +667,6 @@ Partial Public Class setup_systemsettings
     Public Shared Sub UpdatePrivilegedAccountCredentials(ByVal PrivilegedAccountID As String, ByVal UserName As String, ByVal Password As String)
 
         Dim strSQL As String = ""
-        Dim intRowsAffected As Integer
-        intRowsAffected = 0
-        Dim strFinalPassword As String = ""
 
         ' Create new connection and command object
         Using objConnection As New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
@@ -693,7 +679,7 @@ Partial Public Class setup_systemsettings
             objCommand.Parameters.AddWithValue("PrivilegedAccountID", PrivilegedAccountID)
 
             objConnection.Open()
-            intRowsAffected = objCommand.ExecuteNonQuery
+            objCommand.ExecuteNonQuery()
             objConnection.Close()
         End Using
     End Sub
@@ -719,13 +705,13 @@ Partial Public Class setup_systemsettings
             strOkMessage = "ShowVerifyStatus1('UserName and Password matches');"
             ' Both outcomes register under the same "ShowMessage" key, so only one status script
             ' runs per postback.
-            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", strOkMessage.ToString(), True)
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", strOkMessage, True)
         Else
             CheckPasswordButton1.ImageUrl = "~/images/checkpassword_error.png"
 
             ' Show error message to user
             strErrorMessage = "ShowVerifyStatus1('Domain or Account not found, or UserName/Password do not match.');"
-            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", strErrorMessage.ToString(), True)
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", strErrorMessage, True)
         End If
     End Sub
 
@@ -734,8 +720,6 @@ Partial Public Class setup_systemsettings
         Dim ADDomainFQDN As String = ""
         Dim strLoginInfo() As String
         Dim SamAccountName As String
-        Dim CurrentLoginExpire As String = ""
-        Dim IsAuthenticated As Boolean = False
         Dim UserFound As Boolean = False
 
         Try
